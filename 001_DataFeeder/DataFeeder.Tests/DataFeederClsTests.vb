@@ -42,7 +42,7 @@ Public Class DataFeederClsTests
     <Fact> Sub DeleteStocksForSync()
         Fresh("A", "B.NS", "C", "D")
         df.fnDeleteStocksForSync("c,A,B,X")
-        Assert.Equal("A C", Tickers())
+        Assert.Equal("A B.NS C", Tickers())
     End Sub
 
     <Fact> Sub DeleteAllStocks()

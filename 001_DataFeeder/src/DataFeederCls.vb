@@ -43,9 +43,11 @@ Function fnDeleteStocksForSync(strTicker As String) As Integer
         For j = 0 To UBound(tickers)
             Dim tempTicker As String
             tempTicker = tickers(j)
-            ' Only an exact, case-insensitive ticker match keeps a stock. A stored "X.NS" is
-            ' removed unless "X.NS" itself is in the list.
+            ' A stock is kept if it is stored as listed or with ".NS" appended, as fnAddStocks
+            ' counts it. For example, "TCS" keeps a stored "TCS.NS".
             If StrComp(tempTicker, ast.Ticker, vbTextCompare) = 0 Then
+                FoundFlag = True
+            ElseIf StrComp(tempTicker & ".NS", ast.Ticker, vbTextCompare) = 0 Then
                 FoundFlag = True
             End If
             If FoundFlag Then
