@@ -1,4 +1,6 @@
 using System;
+using System.Diagnostics;
+using System.IO;
 using System.Windows.Forms;
 using Xunit;
 
@@ -19,10 +21,26 @@ namespace RenveTec.Tests
                 Assert.Equal("INFY", lv.Items[0].SubItems[2].Text);
                 Assert.True(lv.Items[0].Checked);
 
-                w.Handler("btnRegister_Click", null, f => { w.Captions.Add(((TextBox)Window.Get(f, "txtSerialCode")).Text); f.Close(); });
+                w.Press("btnRegister", f => { w.Captions.Add(((TextBox)Window.Get(f, "txtSerialCode")).Text); f.Close(); });
                 Assert.Equal("REGISTER", w.Captions[0]);
                 Assert.Equal(License.GetSerialCode(), w.Captions[1]);
                 Assert.NotEqual("", w.Captions[1]);
+            }
+        }
+
+        [Fact]
+        public void HelpOpensTheHelpPageWithTheDesktopsViewer()
+        {
+            using (Window w = new Window())
+            {
+                Directory.CreateDirectory("desktop");
+                File.WriteAllText("desktop/xdg-open", "#!/bin/sh\necho \"$1\" > opened.txt\n");
+                Process.Start("chmod", "+x desktop/xdg-open").WaitForExit();
+                Environment.SetEnvironmentVariable("PATH", Path.GetFullPath("desktop") + ":" + Environment.GetEnvironmentVariable("PATH"));
+                File.Delete("opened.txt");
+                w.Press("btnHelp");
+                Window.WaitUntil(() => File.Exists("opened.txt"));
+                Assert.EndsWith("/DataFeederHelp.pdf", File.ReadAllText("opened.txt").Trim());
             }
         }
     }

@@ -45,12 +45,12 @@ namespace RenveTec.Tests
                 w.Refresh();
 
                 // OK with nothing picked is refused and the dialog stays open
-                w.Handler("btnAddStock_Click", null, Window.Click("OK"), Window.Reply(DialogResult.OK), Window.Then(Pick("RELIANCE"), Window.Click("OK")));
+                w.Press("btnAddStock", Window.Click("OK"), Window.Reply(DialogResult.OK), Window.Then(Pick("RELIANCE"), Window.Click("OK")));
                 Assert.Equal(new[] { "Add Stock", "No stock selected", "Add Stock" }, w.Captions);
                 Assert.Equal(new[] { "INFY", "RELIANCE" }, Symbols(w.List));
                 Assert.Equal(0L, Window.Sql("SELECT CHECKED FROM SelectedStockList WHERE INDEXNAME = 'RELIANCE'"));
 
-                w.Handler("btnAddStock_Click", null, Window.Reply(DialogResult.OK));
+                w.Press("btnAddStock", Window.Reply(DialogResult.OK));
                 Assert.Equal(new[] { "CAN'T ADD MORE STOCKS" }, w.Captions);
             }
         }
@@ -74,15 +74,15 @@ namespace RenveTec.Tests
             {
                 w.List.Items[0].Checked = false;
                 Window.WaitFor("SELECT CHECKED FROM SelectedStockList WHERE INDEXNAME = 'INFY'", 0L);
-                w.Handler("btnDelStock_Click", null, Window.Reply(DialogResult.OK));
+                w.Press("btnDelStock", Window.Reply(DialogResult.OK));
                 Assert.Equal(new[] { "Not a single stock selected" }, w.Captions);
 
                 w.List.Items[1].Checked = true;
                 Window.WaitFor("SELECT CHECKED FROM SelectedStockList WHERE INDEXNAME = 'TCS'", 1L);
-                w.Handler("btnDelStock_Click", null, Window.Reply(DialogResult.No));
+                w.Press("btnDelStock", Window.Reply(DialogResult.No));
                 Assert.Equal(2, w.List.Items.Count);
 
-                w.Handler("btnDelStock_Click", null, Window.Reply(DialogResult.Yes));
+                w.Press("btnDelStock", Window.Reply(DialogResult.Yes));
                 Assert.Equal(new[] { "INFY" }, Symbols(w.List));
                 Assert.Equal(1L, Window.Sql("SELECT COUNT(*) FROM SelectedStockList"));
             }
@@ -109,7 +109,7 @@ namespace RenveTec.Tests
         {
             using (Window w = new Window())
             {
-                w.Handler("btnAddNewStocks_Click", null, Window.Reply(DialogResult.OK));
+                w.Press("btnAddNewStocks", Window.Reply(DialogResult.OK));
                 Assert.Equal(new[] { "CAN'T ADD NEW STOCKS" }, w.Captions);
 
                 Window.Sql("DELETE FROM SelectedStockList WHERE INDEXNAME = 'TCS'");

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Reflection;
 using System.Windows.Forms;
@@ -20,11 +21,25 @@ namespace RenveTec.Tests
         public List<string> Captions = new List<string>();
         private Queue<Action<Form>> _answers = new Queue<Action<Form>>();
 
-        // The quote service stand-in, reached through http_proxy as the program reaches the real one
+        // Whether local time is in market hours (weekdays 9:15-15:30), where the live feed runs
+        public static bool MarketHours;
+
+        // The quote service stand-in, reached through http_proxy as the program reaches the real one.
+        // Local time is put in market hours by the time zone, where a zone of -12 to +14 hours can.
         static Window()
         {
             int nPort = ((System.Net.IPEndPoint)QuoteServer.Server.Start(0).LocalEndpoint).Port;
             Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" + nPort);
+
+            for (int nHours = -12; nHours <= 14 && !MarketHours; nHours++)
+            {
+                DateTime dtLocal = DateTime.UtcNow.AddHours(nHours);
+                MarketHours = dtLocal.DayOfWeek != DayOfWeek.Saturday && dtLocal.DayOfWeek != DayOfWeek.Sunday &&
+                              dtLocal.TimeOfDay >= TimeSpan.FromHours(10) && dtLocal.TimeOfDay <= TimeSpan.FromHours(14.5);
+                if (MarketHours)
+                    Environment.SetEnvironmentVariable("TZ", "Etc/GMT" + (nHours > 0 ? "-" : "+") + Math.Abs(nHours));
+            }
+            TimeZoneInfo.ClearCachedData();
         }
 
         public Window()
@@ -32,8 +47,69 @@ namespace RenveTec.Tests
             Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory);
             File.Delete("Stocklist.mdb");
             Sql(File.ReadAllText("Stocklist.sql"));
+            new DataFeeder.DataFeederCls().fnDeleteAllStocks();
+            foreach (string strFile in Directory.GetFiles("C:/GarnoNorDF", "*.txt", SearchOption.AllDirectories))
+                File.Delete(strFile);
             Run(() => Form = new frmDataFeeder(), Reply(DialogResult.OK));
             Form.Show();
+        }
+
+        // The AmiBroker stand-in's one database, as DataFeederCls sees it
+        public static dynamic AmiBroker
+        {
+            get { return Activator.CreateInstance(Type.GetType("Broker.Application, AmiBroker")); }
+        }
+
+        public static string Tickers()
+        {
+            string strTickers = "";
+            for (int i = 0; i < AmiBroker.Stocks.Count; i++)
+                strTickers += " " + AmiBroker.Stocks[i].Ticker;
+            return strTickers.Trim();
+        }
+
+        public static dynamic Quotations(string strTicker)
+        {
+            for (int i = 0; i < AmiBroker.Stocks.Count; i++)
+                if (AmiBroker.Stocks[i].Ticker == strTicker)
+                    return AmiBroker.Stocks[i].Quotations;
+            return null;
+        }
+
+        // Starts a process named Broker, as a running AmiBroker is named
+        public static Process StartBroker()
+        {
+            if (!File.Exists("Broker"))
+                Process.Start("cp", "/bin/sleep Broker").WaitForExit();
+            ProcessStartInfo psi = new ProcessStartInfo("./Broker", "60");
+            psi.UseShellExecute = false;
+            return Process.Start(psi);
+        }
+
+        public void Connect()
+        {
+            using (Process broker = StartBroker())
+            {
+                Press("btnConnectAmiBroker", Reply(DialogResult.OK));
+                broker.Kill();
+            }
+            Assert.Equal(new[] { "Connection is OK" }, Captions);
+        }
+
+        public T Control<T>(string strName)
+        {
+            return (T)Get(Form, strName);
+        }
+
+        // Waits until the condition holds, as the window works on other threads
+        public static void WaitUntil(Func<bool> condition)
+        {
+            for (int i = 0; i < 600 && !condition(); i++)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(50);
+            }
+            Assert.True(condition());
         }
 
         public static object Sql(string strSql)
@@ -67,7 +143,7 @@ namespace RenveTec.Tests
 
         public ListView List
         {
-            get { return (ListView)Get(Form, "lvStocks"); }
+            get { return Control<ListView>("lvStocks"); }
         }
 
         public void Refresh()
@@ -85,9 +161,7 @@ namespace RenveTec.Tests
         /// </summary>
         public static void WaitFor(string strSql, object expected)
         {
-            for (int i = 0; i < 100 && !expected.Equals(Sql(strSql)); i++)
-                System.Threading.Thread.Sleep(50);
-            Assert.Equal(expected, Sql(strSql));
+            WaitUntil(() => expected.Equals(Sql(strSql)));
         }
 
         public static object Get(object o, string strName)
@@ -129,9 +203,9 @@ namespace RenveTec.Tests
             Assert.Empty(_answers);
         }
 
-        public void Handler(string strName, object sender, params Action<Form>[] answers)
+        public void Press(string strButton, params Action<Form>[] answers)
         {
-            Run(() => Call(Form, strName, sender, EventArgs.Empty), answers);
+            Run(() => Control<Button>(strButton).PerformClick(), answers);
         }
 
         public void Dispose()

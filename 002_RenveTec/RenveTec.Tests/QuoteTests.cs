@@ -1,0 +1,157 @@
+using System;
+using System.IO;
+using System.Net;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+
+namespace RenveTec.Tests
+{
+    public class QuoteTests
+    {
+        const string ChartUrl = "http://chartapi.finance.yahoo.com/instrument/1.0/{0}/chartdata;type=quote;range={1}/csv/";
+
+        // The rows the quote service stand-in answers, less the header the window skips
+        private static int ServiceRows(string strUrl, int nHeaderLines)
+        {
+            string[] strLines = new WebClient().DownloadString(strUrl).Trim().Split('\n');
+            return strLines.Length - nHeaderLines;
+        }
+
+        private static void WaitForBackfill(Window w, string strButton)
+        {
+            Window.WaitUntil(() => (bool)Window.Call(w.Form, "IsBackfillComplete") && w.Control<Button>(strButton).Enabled);
+        }
+
+        private static int Weekdays(DateTime dtStart, DateTime dtEnd)
+        {
+            int nDays = 0;
+            for (DateTime dt = dtStart; dt <= dtEnd; dt = dt.AddDays(1))
+                if (dt.DayOfWeek != DayOfWeek.Saturday && dt.DayOfWeek != DayOfWeek.Sunday)
+                    nDays++;
+            return nDays;
+        }
+
+        [Fact]
+        public void BackfillFeedsTheBarsIntoAmiBroker()
+        {
+            using (Window w = new Window())
+            {
+                w.Connect();
+                w.Press("btnBackfill5min");
+                WaitForBackfill(w, "btnBackfill5min");
+                Assert.Equal("INFY NIFTY SENSEX", Window.Tickers());
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 21), Window.Quotations("NIFTY").Count);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "5d"), 21), Window.Quotations("INFY").Count);
+            }
+        }
+
+        [Fact]
+        public void BackfillAsTextFileWritesOneFilePerStock()
+        {
+            using (Window w = new Window())
+            {
+                w.Control<CheckBox>("chkSensex").Checked = false;
+                w.Control<RadioButton>("rdoTextfile").Checked = true;
+                Assert.Equal("Last 1 Day Data", w.Control<Button>("btnBackfill1min").Text);
+                w.Press("btnBackfill1min");
+                WaitForBackfill(w, "btnBackfill1min");
+
+                string[] strRows = File.ReadAllLines("C:/GarnoNorDF/ONEDAY/INFY.txt");
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "1d"), 16), strRows.Length);
+                Assert.Matches(@"^\d\d/\d\d/\d{4},\d\d:\d\d:\d\d,[\d.]+,[\d.]+,[\d.]+,[\d.]+,\d+$", strRows[0]);
+                Assert.True(File.Exists("C:/GarnoNorDF/ONEDAY/NIFTY.txt"));
+                Assert.False(File.Exists("C:/GarnoNorDF/ONEDAY/SENSEX.txt"));
+                Assert.Equal("", Window.Tickers());
+            }
+        }
+
+        [Fact]
+        public void EodAsksTheRangeIsRefusedInTrialAndDownloadsItBehindThatCheck()
+        {
+            using (Window w = new Window())
+            {
+                w.Connect();
+                DateTime dtStart = DateTime.Today.AddDays(-20);
+                w.Press("btnBackfillEOD",
+                    Window.Then(f => ((DateTimePicker)Window.Get(f, "dtpStart")).Value = DateTime.Today.AddDays(1), Window.Click("OK")),
+                    Window.Reply(DialogResult.OK),
+                    Window.Then(f => ((DateTimePicker)Window.Get(f, "dtpStart")).Value = dtStart, Window.Click("OK")),
+                    Window.Reply(DialogResult.OK));
+                Assert.Equal(new[] { "Select the Date Range", "WRONG DATE RANGE", "Select the Date Range", "BACKFILL WITH EOD DATA NOT AVAILABLE" }, w.Captions);
+                Assert.Equal("", Window.Tickers());
+
+                ThreadBackfillData data = new ThreadBackfillData();
+                data.strStockName = "NIFTY";
+                data.strIndexName = "^NSEI";
+                data.bfDataType = BackfillDataType.EOD;
+                Window.Call(w.Form, "BackfillData", data);
+                dynamic quotations = Window.Quotations("NIFTY");
+                Assert.InRange(quotations.Count, Weekdays(dtStart, DateTime.Today) - 1, Weekdays(dtStart, DateTime.Today));
+                Assert.Equal(dtStart.AddDays(dtStart.DayOfWeek == DayOfWeek.Saturday ? 2 : dtStart.DayOfWeek == DayOfWeek.Sunday ? 1 : 0).AddHours(16), quotations[0].Date);
+            }
+        }
+
+        [Fact]
+        public void StartFeedsLiveDataAtEachRefreshUntilStop()
+        {
+            using (Window w = new Window())
+            {
+                w.Connect();
+                File.Delete("C:/GarnoNorDF/AmiBrokerDB/LiveData.txt");
+                w.Control<ComboBox>("cmbRefreshRate").SelectedIndex = 0;
+                System.Timers.Timer timer = (System.Timers.Timer)typeof(frmDataFeeder).GetField("_timer", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
+                Assert.Equal(5000, timer.Interval);
+
+                w.Press("btnStart", Window.MarketHours ? new Action<Form>[0] : new[] { Window.Reply(DialogResult.OK) });
+                Assert.True(timer.Enabled);
+                Assert.False(w.Control<Button>("btnStart").Enabled);
+                if (Window.MarketHours)
+                {
+                    Window.WaitUntil(() => Window.Quotations("INFY") != null && Window.Quotations("NIFTY") != null);
+                    string[] strLines = File.ReadAllLines("C:/GarnoNorDF/AmiBrokerDB/LiveData.txt");
+                    Assert.Equal(new[] { "NIFTY", "INFY" }, Array.ConvertAll(strLines, strLine => strLine.Split(',')[0]));
+                }
+                else
+                {
+                    Assert.Equal(new[] { "IT IS NOT A MARKET TIME" }, w.Captions);
+                    Thread.Sleep(6000);
+                    Assert.Equal("", Window.Tickers());
+                }
+
+                w.Press("btnStop");
+                Assert.False(timer.Enabled);
+                Assert.True(w.Control<Button>("btnStart").Enabled);
+            }
+        }
+
+        [Fact]
+        public void BackFillDownloadsEachStockAndSetsTheEventAfterTheLast()
+        {
+            using (new Window())
+            {
+                ManualResetEvent done = new ManualResetEvent(false);
+                BackFill backFill = new BackFill(done, 2, false);
+                ThreadBackfillData data = new ThreadBackfillData();
+                data.bfDataType = BackfillDataType.FIVEMIN;
+                data.strStockName = "NIFTY";
+                data.strIndexName = "^NSEI";
+                ThreadPool.QueueUserWorkItem(backFill.BackfillData, data);
+                data.strStockName = "TCS";
+                data.strIndexName = "TCS.NS";
+                ThreadPool.QueueUserWorkItem(backFill.BackfillData, data);
+                Assert.True(done.WaitOne(30000));
+                Assert.True(File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/NIFTY.txt").Length > 300);
+                Assert.True(File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/TCS.txt").Length > 300);
+
+                done.Reset();
+                data.bfDataType = BackfillDataType.EOD;
+                data.startDate = DateTime.Today.AddDays(-14);
+                data.endDate = DateTime.Today;
+                new BackFill(done, 1, true).BackfillData(data);
+                Assert.True(done.WaitOne(0));
+                Assert.InRange(Window.Quotations("TCS").Count, 9, 11);
+            }
+        }
+    }
+}
