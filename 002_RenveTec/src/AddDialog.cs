@@ -14,7 +14,6 @@ namespace RenveTec
         //the connection string of the stock list database, the one the main window uses
         public const string ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=Stocklist.mdb";
 
-        private OleDbConnection _thisConnection = new OleDbConnection(ConnectionString);
         private ListView lvStocks = new ListView();
 
         public AddDialog()
@@ -43,8 +42,9 @@ namespace RenveTec
             this.FormBorderStyle = FormBorderStyle.FixedDialog;
             this.StartPosition = FormStartPosition.CenterParent;
 
-            _thisConnection.Open();
-            OleDbCommand cmdRetrieve = _thisConnection.CreateCommand();
+            OleDbConnection thisConnection = new OleDbConnection(ConnectionString);
+            thisConnection.Open();
+            OleDbCommand cmdRetrieve = thisConnection.CreateCommand();
             cmdRetrieve.CommandText = "SELECT COMPNAME, INDEXNAME FROM StockList WHERE INDEXNAME NOT IN " +
                                       "(SELECT INDEXNAME FROM SelectedStockList) ORDER BY COMPNAME";
             OleDbDataReader stkReader = cmdRetrieve.ExecuteReader();
@@ -53,7 +53,7 @@ namespace RenveTec
                 lvStocks.Items.Add(new ListViewItem(new string[] { stkReader["COMPNAME"].ToString(), stkReader["INDEXNAME"].ToString() }));
             }
             stkReader.Close();
-            _thisConnection.Close();
+            thisConnection.Close();
         }
 
         private void btnOK_Click(object sender, EventArgs e)
@@ -65,15 +65,24 @@ namespace RenveTec
             }
 
             ListViewItem item = lvStocks.SelectedItems[0];
-            _thisConnection.Open();
-            OleDbCommand cmd = _thisConnection.CreateCommand();
-            cmd.CommandText = "INSERT INTO SelectedStockList (COMPNAME, INDEXNAME, CHECKED) VALUES (?, ?, 0)";
-            cmd.Parameters.AddWithValue("@COMPNAME", item.SubItems[0].Text);
-            cmd.Parameters.AddWithValue("@INDEXNAME", item.SubItems[1].Text);
-            cmd.ExecuteNonQuery();
-            _thisConnection.Close();
+            AddToStockList(item.SubItems[0].Text, item.SubItems[1].Text);
 
             this.DialogResult = DialogResult.OK;
+        }
+
+        /// <summary>
+        /// Inserts a stock, unticked, into the stock list (table SelectedStockList)
+        /// </summary>
+        public static void AddToStockList(string strStockName, string strSymbol)
+        {
+            OleDbConnection thisConnection = new OleDbConnection(ConnectionString);
+            thisConnection.Open();
+            OleDbCommand cmd = thisConnection.CreateCommand();
+            cmd.CommandText = "INSERT INTO SelectedStockList (COMPNAME, INDEXNAME, CHECKED) VALUES (?, ?, 0)";
+            cmd.Parameters.AddWithValue("@COMPNAME", strStockName);
+            cmd.Parameters.AddWithValue("@INDEXNAME", strSymbol);
+            cmd.ExecuteNonQuery();
+            thisConnection.Close();
         }
     }
 }

@@ -1,5 +1,4 @@
 using System;
-using System.Data.OleDb;
 using System.Drawing;
 using System.Windows.Forms;
 
@@ -53,14 +52,7 @@ namespace RenveTec
                 return;
             }
 
-            OleDbConnection thisConnection = new OleDbConnection(AddDialog.ConnectionString);
-            thisConnection.Open();
-            OleDbCommand cmd = thisConnection.CreateCommand();
-            cmd.CommandText = "INSERT INTO SelectedStockList (COMPNAME, INDEXNAME, CHECKED) VALUES (?, ?, 0)";
-            cmd.Parameters.AddWithValue("@COMPNAME", strStockName);
-            cmd.Parameters.AddWithValue("@INDEXNAME", strSymbol);
-            cmd.ExecuteNonQuery();
-            thisConnection.Close();
+            AddDialog.AddToStockList(strStockName, strSymbol);
 
             this.DialogResult = DialogResult.OK;
         }
