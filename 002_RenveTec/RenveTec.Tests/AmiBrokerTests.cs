@@ -32,6 +32,8 @@ namespace RenveTec.Tests
                     w.Press("btnConnectAmiBroker", Window.Reply(DialogResult.OK));
                     one.Kill();
                     two.Kill();
+                    one.WaitForExit();
+                    two.WaitForExit();
                 }
                 Assert.Equal(new[] { "Connection not established" }, w.Captions);
                 Assert.Equal(Color.Red, btnConnect.BackColor);

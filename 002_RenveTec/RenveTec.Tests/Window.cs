@@ -92,6 +92,7 @@ namespace RenveTec.Tests
             {
                 Press("btnConnectAmiBroker", Reply(DialogResult.OK));
                 broker.Kill();
+                broker.WaitForExit();
             }
             Assert.Equal(new[] { "Connection is OK" }, Captions);
         }
