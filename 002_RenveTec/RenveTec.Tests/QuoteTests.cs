@@ -141,8 +141,9 @@ namespace RenveTec.Tests
                 data.strIndexName = "TCS.NS";
                 ThreadPool.QueueUserWorkItem(backFill.BackfillData, data);
                 Assert.True(done.WaitOne(30000));
-                Assert.True(File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/NIFTY.txt").Length > 300);
-                Assert.True(File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/TCS.txt").Length > 300);
+                // BackFill skips 23 lines of the answer, the header and two bars
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 23), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/NIFTY.txt").Length);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "TCS.NS", "5d"), 23), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/TCS.txt").Length);
 
                 done.Reset();
                 data.bfDataType = BackfillDataType.EOD;
