@@ -26,13 +26,15 @@ namespace RenveTec
             this.ShowInTaskbar = false;
         }
 
-        // The main window aborts the splash thread when it is done. The whole modal loop runs in a
+        // The main window aborts the splash thread when it is done. The whole message loop runs in a
         // finally block, where an abort waits, and the splash closes itself once the abort is
         // requested: so the thread never stops halfway through a call to the window system, which
-        // under Mono loses window events that the main window waits for.
+        // under Mono loses window events that the main window waits for. The loop is not modal:
+        // Mono keeps one stack of modal windows and one set of windows disabled by them for all
+        // threads, so a modal splash closing while the main window's first message box is open
+        // breaks that stack or leaves the main window disabled.
         public new DialogResult ShowDialog()
         {
-            DialogResult dr = DialogResult.None;
             System.Windows.Forms.Timer tmrAbort = new System.Windows.Forms.Timer();
             tmrAbort.Interval = 50;
             tmrAbort.Tick += delegate
@@ -41,8 +43,8 @@ namespace RenveTec
                     Close();
             };
             tmrAbort.Start();
-            try { } finally { dr = base.ShowDialog(); }
-            return dr;
+            try { } finally { Application.Run(this); }
+            return DialogResult;
         }
     }
 }
