@@ -1056,7 +1056,7 @@ namespace RenveTec
 
             if (IsBackfillComplete())
             {
-                EnableAllControls();
+                BeginInvoke(new MethodInvoker(EnableAllControls));
             }
         }
 
