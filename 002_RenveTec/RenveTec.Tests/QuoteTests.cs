@@ -72,6 +72,9 @@ namespace RenveTec.Tests
             using (Window w = new Window())
             {
                 w.Connect();
+                w.Press("btnBackfill1min");
+                WaitForBackfill(w, "btnBackfill1min");
+                int nBars = Window.Quotations("NIFTY").Count;
                 DateTime dtStart = DateTime.Today.AddDays(-20);
                 w.Press("btnBackfillEOD",
                     Window.Then(f => ((DateTimePicker)Window.Get(f, "dtpStart")).Value = DateTime.Today.AddDays(1), Window.Click("OK")),
@@ -79,7 +82,13 @@ namespace RenveTec.Tests
                     Window.Then(f => ((DateTimePicker)Window.Get(f, "dtpStart")).Value = dtStart, Window.Click("OK")),
                     Window.Reply(DialogResult.OK));
                 Assert.Equal(new[] { "Select the Date Range", "WRONG DATE RANGE", "Select the Date Range", "BACKFILL WITH EOD DATA NOT AVAILABLE" }, w.Captions);
-                Assert.Equal("", Window.Tickers());
+                Assert.Equal(nBars, Window.Quotations("NIFTY").Count);
+
+                // The refused backfill leaves the earlier one's count complete, so the other buttons still answer
+                w.Press("btnAddStock", Window.Reply(DialogResult.OK));
+                Assert.Equal(new[] { "CAN'T ADD MORE STOCKS" }, w.Captions);
+
+                new DataFeeder.DataFeederCls().fnDeleteAllStocks();
 
                 ThreadBackfillData data = new ThreadBackfillData();
                 data.strStockName = "NIFTY";

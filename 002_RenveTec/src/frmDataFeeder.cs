@@ -784,7 +784,6 @@ namespace RenveTec
                 return;
 
 
-            _nBackfillCompleted = 0;
             ThreadBackfillData thBackfillData = new ThreadBackfillData();
 
             BackfillDataType backfillType;
@@ -826,6 +825,7 @@ namespace RenveTec
 
             thBackfillData.bfDataType = backfillType;
 
+            _nBackfillCompleted = 0;
             _nTotalStocksForBackFill = 0;
             if (_bNifty)
                 _nTotalStocksForBackFill++;
