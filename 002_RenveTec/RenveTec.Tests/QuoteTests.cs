@@ -117,7 +117,9 @@ namespace RenveTec.Tests
                 Assert.False(w.Control<Button>("btnStart").Enabled);
                 if (Window.MarketHours)
                 {
-                    Window.WaitUntil(() => Window.Quotations("INFY") != null && Window.Quotations("NIFTY") != null);
+                    // Each refresh after the first adds one live quotation a symbol, the third one too
+                    Window.WaitUntil(() => Window.Quotations("INFY") != null && Window.Quotations("INFY").Count >= 2 &&
+                                           Window.Quotations("NIFTY") != null && Window.Quotations("NIFTY").Count >= 2);
                     string[] strLines = File.ReadAllLines("C:/GarnoNorDF/AmiBrokerDB/LiveData.txt");
                     Assert.Equal(new[] { "NIFTY", "INFY" }, Array.ConvertAll(strLines, strLine => strLine.Split(',')[0]));
                 }

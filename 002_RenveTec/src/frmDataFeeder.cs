@@ -1280,6 +1280,7 @@ namespace RenveTec
                 {
                     _sLiveData.Add(str);
                 }
+                srData.Close();
 
             }
             catch (System.Exception ex)
