@@ -29,21 +29,23 @@ namespace RenveTec
         // The main window aborts the splash thread when it is done. The whole message loop runs in a
         // finally block, where an abort waits, and the splash closes itself once the abort is
         // requested: so the thread never stops halfway through a call to the window system, which
-        // under Mono loses window events that the main window waits for. The loop is not modal:
-        // Mono keeps one stack of modal windows and one set of windows disabled by them for all
-        // threads, so a modal splash closing while the main window's first message box is open
-        // breaks that stack or leaves the main window disabled.
+        // under Mono loses window events that the main window waits for. The loop is neither modal
+        // nor Application.Run: Mono keeps one stack of modal windows for all threads, which a modal
+        // splash closing beside the main window's first message box breaks, and Application.Run on
+        // this thread was seen to leave the main window's thread spinning with no window shown.
         public new DialogResult ShowDialog()
         {
-            System.Windows.Forms.Timer tmrAbort = new System.Windows.Forms.Timer();
-            tmrAbort.Interval = 50;
-            tmrAbort.Tick += delegate
+            try { }
+            finally
             {
-                if ((Thread.CurrentThread.ThreadState & ThreadState.AbortRequested) != 0)
-                    Close();
-            };
-            tmrAbort.Start();
-            try { } finally { Application.Run(this); }
+                Show();
+                while (Visible && (Thread.CurrentThread.ThreadState & ThreadState.AbortRequested) == 0)
+                {
+                    Application.DoEvents();
+                    Thread.Sleep(50);
+                }
+                Close();
+            }
             return DialogResult;
         }
     }
