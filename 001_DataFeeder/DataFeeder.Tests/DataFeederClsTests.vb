@@ -53,7 +53,7 @@ Public Class DataFeederClsTests
 
     <Fact> Sub ParseCsv()
         Assert.Equal({"A", "B C", "D"}, df.parseCsv("  A, B C,""D"" "))
-        Assert.Null(df.parseCsv(" "))
+        Assert.Empty(df.parseCsv(" "))
     End Sub
 
     <Fact> Sub AddQuotationsforDataDownload()

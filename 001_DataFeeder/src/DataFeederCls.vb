@@ -110,11 +110,11 @@ End Function
 
 ''' <summary>
 ''' Splits one line on commas and trims each field. A field starting with a quote takes the text up
-''' to the next quote. Blank input never enters the loop and returns no array.
+''' to the next quote. Blank input never enters the loop and returns an empty array.
 ''' </summary>
 Function parseCsv(ByVal lineIn As String) As String()
 
-Dim retVal() As String, strIn As String
+Dim retVal(-1) As String, strIn As String
 Dim j As Integer, iCounter As Integer
    
     iCounter = 0
