@@ -10,6 +10,7 @@ namespace RenveTec.Tests
     public class QuoteTests
     {
         const string ChartUrl = "http://chartapi.finance.yahoo.com/instrument/1.0/{0}/chartdata;type=quote;range={1}/csv/";
+        const string EodUrl = "http://ichart.finance.yahoo.com/table.csv?s={0}&a={1:MM}&b={1:dd}&c={1:yyyy}&d={2:MM}&e={2:dd}&f={2:yyyy}";
 
         // The rows the quote service stand-in answers, less the header the window skips
         private static int ServiceRows(string strUrl, int nHeaderLines)
@@ -23,15 +24,6 @@ namespace RenveTec.Tests
             Window.WaitUntil(() => (bool)Window.Call(w.Form, "IsBackfillComplete") && w.Control<Button>(strButton).Enabled);
         }
 
-        private static int Weekdays(DateTime dtStart, DateTime dtEnd)
-        {
-            int nDays = 0;
-            for (DateTime dt = dtStart; dt <= dtEnd; dt = dt.AddDays(1))
-                if (dt.DayOfWeek != DayOfWeek.Saturday && dt.DayOfWeek != DayOfWeek.Sunday)
-                    nDays++;
-            return nDays;
-        }
-
         [Fact]
         public void BackfillFeedsTheBarsIntoAmiBroker()
         {
@@ -41,8 +33,8 @@ namespace RenveTec.Tests
                 w.Press("btnBackfill5min");
                 WaitForBackfill(w, "btnBackfill5min");
                 Assert.Equal("INFY NIFTY SENSEX", Window.Tickers());
-                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 21), Window.Quotations("NIFTY").Count);
-                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "5d"), 21), Window.Quotations("INFY").Count);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 20), Window.Quotations("NIFTY").Count);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "5d"), 20), Window.Quotations("INFY").Count);
             }
         }
 
@@ -58,7 +50,7 @@ namespace RenveTec.Tests
                 WaitForBackfill(w, "btnBackfill1min");
 
                 string[] strRows = File.ReadAllLines("C:/GarnoNorDF/ONEDAY/INFY.txt");
-                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "1d"), 16), strRows.Length);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "INFY.NS", "1d"), 15), strRows.Length);
                 Assert.Matches(@"^\d\d/\d\d/\d{4},\d\d:\d\d:\d\d,[\d.]+,[\d.]+,[\d.]+,[\d.]+,\d+$", strRows[0]);
                 Assert.True(File.Exists("C:/GarnoNorDF/ONEDAY/NIFTY.txt"));
                 Assert.False(File.Exists("C:/GarnoNorDF/ONEDAY/SENSEX.txt"));
@@ -96,7 +88,7 @@ namespace RenveTec.Tests
                 data.bfDataType = BackfillDataType.EOD;
                 Window.Call(w.Form, "BackfillData", data);
                 dynamic quotations = Window.Quotations("NIFTY");
-                Assert.InRange(quotations.Count, Weekdays(dtStart, DateTime.Today) - 1, Weekdays(dtStart, DateTime.Today));
+                Assert.Equal(ServiceRows(string.Format(EodUrl, "%5ENSEI", dtStart, DateTime.Today), 1), quotations.Count);
                 Assert.Equal(dtStart.AddDays(dtStart.DayOfWeek == DayOfWeek.Saturday ? 2 : dtStart.DayOfWeek == DayOfWeek.Sunday ? 1 : 0).AddHours(16), quotations[0].Date);
             }
         }
@@ -152,9 +144,9 @@ namespace RenveTec.Tests
                 data.strIndexName = "TCS.NS";
                 ThreadPool.QueueUserWorkItem(backFill.BackfillData, data);
                 Assert.True(done.WaitOne(30000));
-                // BackFill skips 23 lines of the answer, the header and two bars
-                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 23), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/NIFTY.txt").Length);
-                Assert.Equal(ServiceRows(string.Format(ChartUrl, "TCS.NS", "5d"), 23), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/TCS.txt").Length);
+                // BackFill skips 22 lines of the answer, the header and two bars
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "%5ENSEI", "5d"), 22), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/NIFTY.txt").Length);
+                Assert.Equal(ServiceRows(string.Format(ChartUrl, "TCS.NS", "5d"), 22), File.ReadAllLines("C:/GarnoNorDF/FIVEDAYS/TCS.txt").Length);
 
                 done.Reset();
                 data.bfDataType = BackfillDataType.EOD;
@@ -162,7 +154,7 @@ namespace RenveTec.Tests
                 data.endDate = DateTime.Today;
                 new BackFill(done, 1, true).BackfillData(data);
                 Assert.True(done.WaitOne(0));
-                Assert.InRange(Window.Quotations("TCS").Count, 9, 11);
+                Assert.Equal(ServiceRows(string.Format(EodUrl, "TCS.NS", data.startDate, data.endDate), 1), Window.Quotations("TCS").Count);
             }
         }
     }

@@ -188,7 +188,7 @@ namespace RenveTec
                 int intReadLines = 0;
                 // Read the data until the EOF
                 // Do not take the Yahoo Header
-                while ((strReadLine = twFileReaderFromWeb.ReadLine()) != null && intReadLines < intOffset)
+                while (intReadLines < intOffset && (strReadLine = twFileReaderFromWeb.ReadLine()) != null)
                 {
                     intReadLines++;
                 }

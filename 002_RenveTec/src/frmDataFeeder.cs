@@ -983,7 +983,7 @@ namespace RenveTec
                 StreamReader srWebData = new StreamReader(readStream);
                 StreamWriter swWrite = new StreamWriter(streamRead);
 
-                int j = 0;
+                int j = 1;  // header lines read
                 string str;
                 str = srWebData.ReadLine();
                 while ((str != null) && (j < nSkipInitialLines))

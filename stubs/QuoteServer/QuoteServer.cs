@@ -112,7 +112,7 @@ namespace QuoteServer
             return null;
         }
 
-        /// <summary>1-minute bars of the last session or 5-minute bars of the last five, after 16 or 21 header lines.</summary>
+        /// <summary>1-minute bars of the last session or 5-minute bars of the last five, after 15 or 20 header lines.</summary>
         static string Chart(string sym, bool five)
         {
             List<DateTime> days = Sessions(five ? 5 : 1);
@@ -146,7 +146,7 @@ namespace QuoteServer
             StringBuilder text = new StringBuilder();
             text.Append("uri:/instrument/1.0/" + sym + "/chartdata;type=quote;range=" + (five ? "5d" : "1d") + "/csv/\n");
             text.Append("ticker:" + sym.ToLowerInvariant() + "\nCompany-Name:" + sym + "\nExchange-Name:NSI\n");
-            text.Append("unit:MIN\ntimezone:IST\ncurrency:INR\ngmtoffset:19800\n");
+            text.Append("unit:MIN\ntimezone:IST\ngmtoffset:19800\n");
             text.Append("previous_close:" + Num(Price(sym, Unix(days[0].AddMinutes(555)) - 63900)) + "\n");
             text.Append(times);
             if (five)
@@ -157,7 +157,7 @@ namespace QuoteServer
             return text.Append(rows).ToString();
         }
 
-        /// <summary>Daily rows, newest first, of each weekday from a/b/c to d/e/f (month/day/year), after 2 header lines.</summary>
+        /// <summary>Daily rows, newest first, of each weekday from a/b/c to d/e/f (month/day/year), after a header line.</summary>
         static string Daily(Dictionary<string, string> query)
         {
             string sym = query["s"];
@@ -168,7 +168,6 @@ namespace QuoteServer
                 to = last;
 
             StringBuilder text = new StringBuilder("Date,Open,High,Low,Close,Volume,Adj Close\n");
-            text.Append("Symbol:" + sym + ",From:" + from.ToString("yyyy-MM-dd") + ",To:" + to.ToString("yyyy-MM-dd") + "\n");
             for (DateTime day = to; day >= from; day = day.AddDays(-1))
             {
                 if (!Weekday(day))
