@@ -96,12 +96,13 @@ namespace RenveTec.Tests
         [Fact]
         public void StartFeedsLiveDataAtEachRefreshUntilStop()
         {
+            System.Timers.Timer timer;
             using (Window w = new Window())
             {
                 w.Connect();
                 File.Delete("C:/GarnoNorDF/AmiBrokerDB/LiveData.txt");
                 w.Control<ComboBox>("cmbRefreshRate").SelectedIndex = 0;
-                System.Timers.Timer timer = (System.Timers.Timer)typeof(frmDataFeeder).GetField("_timer", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
+                timer = (System.Timers.Timer)typeof(frmDataFeeder).GetField("_timer", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).GetValue(null);
                 Assert.Equal(5000, timer.Interval);
 
                 w.Press("btnStart", Window.MarketHours ? new Action<Form>[0] : new[] { Window.Reply(DialogResult.OK) });
@@ -122,6 +123,16 @@ namespace RenveTec.Tests
                     Assert.Equal("", Window.Tickers());
                 }
 
+                w.Press("btnStop");
+                Assert.False(timer.Enabled);
+                Assert.True(w.Control<Button>("btnStart").Enabled);
+            }
+
+            // As a text file the feed needs no AmiBroker, to start or to stop
+            using (Window w = new Window())
+            {
+                w.Control<RadioButton>("rdoTextfile").Checked = true;
+                w.Press("btnStart", Window.MarketHours ? new Action<Form>[0] : new[] { Window.Reply(DialogResult.OK) });
                 w.Press("btnStop");
                 Assert.False(timer.Enabled);
                 Assert.True(w.Control<Button>("btnStart").Enabled);

@@ -482,7 +482,7 @@ namespace RenveTec
         /// </summary>
         private void btnStop_Click(object sender, System.EventArgs e)
         {
-            if (!CheckAmiBrokerConnection())
+            if (rdoAmibroker.Checked && !CheckAmiBrokerConnection())
                 return;
 
             ((Button)sender).Enabled = false;
