@@ -728,7 +728,7 @@ namespace RenveTec
 
             thData.stkData.strIndexName = e.Item.SubItems[2].Text;
 
-            ThreadPool.QueueUserWorkItem(new WaitCallback(UpdateDBforStockListChanges), thData);
+            UpdateDBforStockListChanges(thData);
                
         }
 

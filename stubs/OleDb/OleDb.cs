@@ -1,7 +1,7 @@
 // Stands in for System.Data.OleDb with the Jet provider (Microsoft.Jet.OLEDB.4.0), which Mono lacks
 // (its OleDb throws "OleDb is not implemented"). Only the members the program calls; each hands its work
 // to SQLite through Mono.Data.Sqlite on the file the connection string's Data Source names.
-// One connection is shared by the UI thread and thread-pool threads, so each call locks on the connection.
+// Each call locks on the connection, so that threads sharing one take turns.
 using System.Collections.Generic;
 using System.Data.Common;
 using Mono.Data.Sqlite;
