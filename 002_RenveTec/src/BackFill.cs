@@ -21,7 +21,7 @@ namespace RenveTec
         private ManualResetEvent _doneEvent;
 
         // Used to cookie for the HTTP Requests
-        private static RequesstWithCookie _reqCookie = new RequesstWithCookie("http://chartapi.finance.yahoo.com");
+        private static RequestWithCookie _reqCookie = new RequestWithCookie("http://chartapi.finance.yahoo.com");
 
         // Class variable used in several methods
         private static readonly DateTime _offset = new DateTime(1970, 1, 1);

@@ -56,8 +56,8 @@ namespace RenveTec
         private List<SymbolData> _symPrevDataList = new List<SymbolData>();
 
         //Web requests keeping the cookies of the quote services
-        private RequesstWithCookie _reqCookie;
-        private RequesstWithCookie _reqLiveDataCookie;
+        private RequestWithCookie _reqCookie;
+        private RequestWithCookie _reqLiveDataCookie;
 
         //To hold the connection
         private OleDbConnection _thisConnection;
@@ -234,8 +234,8 @@ namespace RenveTec
 
             lblMessage.Text = strMessage;
 
-            _reqCookie = new RequesstWithCookie("http://chartapi.finance.yahoo.com");
-            _reqLiveDataCookie = new RequesstWithCookie("http://download.finance.yahoo.com");
+            _reqCookie = new RequestWithCookie("http://chartapi.finance.yahoo.com");
+            _reqLiveDataCookie = new RequestWithCookie("http://download.finance.yahoo.com");
         }
 
         /// <summary>

@@ -7,12 +7,12 @@ namespace RenveTec
     /// Makes the web requests to one quote service, all of them sharing one cookie container,
     /// so the cookies the service sets are sent back with the next requests
     /// </summary>
-    public class RequesstWithCookie
+    public class RequestWithCookie
     {
         private Uri _baseUri;
         private CookieContainer _cookies = new CookieContainer();
 
-        public RequesstWithCookie(string strBaseAddress)
+        public RequestWithCookie(string strBaseAddress)
         {
             _baseUri = new Uri(strBaseAddress);
         }
