@@ -30,7 +30,7 @@ namespace RenveTec
         private Boolean _bAmibroker;
 
         // Used to count the threads not yet completed
-        private static int _numerOfThreadsNotYetCompleted = 0;
+        private static int _numberOfThreadsNotYetCompleted = 0;
 
         //Constructor
         public BackFill(ManualResetEvent doneEvent, int maxThread, Boolean bAmibroker)
@@ -38,7 +38,7 @@ namespace RenveTec
             // The pending-thread count is static, so every new BackFill resets it for all threads.
             // Only one batch can be in flight, and maxThread must equal the number of BackfillData
             // calls queued.
-            BackFill._numerOfThreadsNotYetCompleted = maxThread;
+            BackFill._numberOfThreadsNotYetCompleted = maxThread;
             _doneEvent = doneEvent;
             _bAmibroker = bAmibroker;
         }
@@ -166,9 +166,9 @@ namespace RenveTec
 
                         // Format the string with the exactly Format
                         IFormatProvider provider1 = new System.Globalization.CultureInfo("en-US", true);
-                        String DateTimeToCnvert = strSubstring[0] + " " + strSubstring[1];
+                        String DateTimeToConvert = strSubstring[0] + " " + strSubstring[1];
                         // Parse the string 
-                        LastDateTime = System.DateTime.Parse(DateTimeToCnvert, provider1, DateTimeStyles.NoCurrentDateDefault);
+                        LastDateTime = System.DateTime.Parse(DateTimeToConvert, provider1, DateTimeStyles.NoCurrentDateDefault);
 
                         OldFile.Close();
                     }
@@ -221,12 +221,12 @@ namespace RenveTec
                         {
                             if (bStepOneStart == false)
                             {
-                                // Format the string ass exactly as needed
+                                // Format the string exactly as needed
 
                                 IFormatProvider provider4 = new System.Globalization.CultureInfo("en-US", true);
-                                String DateTimeToCnvert = GetDateTimeFromOffset(Convert.ToInt32(strValuesSplit[0]));
+                                String DateTimeToConvert = GetDateTimeFromOffset(Convert.ToInt32(strValuesSplit[0]));
                                 // Parse the string 
-                                DateTime ThisDateTime = System.DateTime.Parse(DateTimeToCnvert, provider4, DateTimeStyles.NoCurrentDateDefault);
+                                DateTime ThisDateTime = System.DateTime.Parse(DateTimeToConvert, provider4, DateTimeStyles.NoCurrentDateDefault);
 
                                 if (ThisDateTime > LastDateTime)
                                 {
@@ -277,7 +277,7 @@ namespace RenveTec
 
             // Interlocked keeps the shared count exact across threads. Only the thread that brings
             // it to zero sets the event.
-            if (Interlocked.Decrement(ref _numerOfThreadsNotYetCompleted) == 0)
+            if (Interlocked.Decrement(ref _numberOfThreadsNotYetCompleted) == 0)
             {
                 _doneEvent.Set();
             }

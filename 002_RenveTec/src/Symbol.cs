@@ -1,6 +1,6 @@
 namespace RenveTec
 {
-    // Sroctures used, one using both exchanges RIC
+    // Structures used, one using both exchanges RIC
     internal struct Symbol
     {
         /// <summary>

@@ -1307,7 +1307,7 @@ namespace RenveTec
             int i = 0;
 
             strStockName = "";
-            long templONEMINDiffVolume = 0;
+            long lDiffVolume = 0;
             double dCurrPrice = 0;
             double dPrevPrice = 0;
 
@@ -1317,12 +1317,12 @@ namespace RenveTec
             string strTimeStamp = datetime.ToString("d", DateTimeFormatInfo.InvariantInfo) + "," + datetime.ToString("T", DateTimeFormatInfo.InvariantInfo);
 
             string strWritePath = @"C:\GarnoNorDF\AmiBrokerDB\LiveData.txt";
-            FileStream fsAmiBrokerNIFTYlog = null;
-            StreamWriter swAmiBrokerNIFTY = null;
+            FileStream fsLiveData = null;
+            StreamWriter swLiveData = null;
             try
             {
-                fsAmiBrokerNIFTYlog = new FileStream(strWritePath, FileMode.Create, FileAccess.Write);
-                swAmiBrokerNIFTY = new StreamWriter(fsAmiBrokerNIFTYlog);
+                fsLiveData = new FileStream(strWritePath, FileMode.Create, FileAccess.Write);
+                swLiveData = new StreamWriter(fsLiveData);
 
                 double dcurrprice = 0;
                 double dpreprice = 0;
@@ -1349,23 +1349,23 @@ namespace RenveTec
                         {
                             dPrevPrice = Convert.ToDouble(_symPrevDataList[i].strPrevPrice);
                             dCurrPrice = Convert.ToDouble(strSplitParams[1]);
-                            string sstr1;
-                            string sstr2;
+                            string strHighPrice;
+                            string strLowPrice;
                             if (dPrevPrice > dCurrPrice)
                             {
-                                sstr1 = Convert.ToString(dPrevPrice);
-                                sstr2 = Convert.ToString(dCurrPrice);
+                                strHighPrice = Convert.ToString(dPrevPrice);
+                                strLowPrice = Convert.ToString(dCurrPrice);
                             }
                             else
                             {
-                                sstr1 = Convert.ToString(dCurrPrice);
-                                sstr2 = Convert.ToString(dPrevPrice);
+                                strHighPrice = Convert.ToString(dCurrPrice);
+                                strLowPrice = Convert.ToString(dPrevPrice);
                             }
 
                             strReqData = strStockName;
-                            templONEMINDiffVolume = Convert.ToInt64(strSplitParams[2]) - _symPrevDataList[i].lPrevVolume;
-                            strReqData = strReqData + "," + strTimeStamp + "," + strSplitParams[1] + "," + sstr1 + "," + sstr2 + "," + _symPrevDataList[i].strPrevPrice + "," + Convert.ToString(templONEMINDiffVolume);
-                            swAmiBrokerNIFTY.WriteLine(strReqData);
+                            lDiffVolume = Convert.ToInt64(strSplitParams[2]) - _symPrevDataList[i].lPrevVolume;
+                            strReqData = strReqData + "," + strTimeStamp + "," + strSplitParams[1] + "," + strHighPrice + "," + strLowPrice + "," + _symPrevDataList[i].strPrevPrice + "," + Convert.ToString(lDiffVolume);
+                            swLiveData.WriteLine(strReqData);
                         }
 
 
@@ -1378,8 +1378,8 @@ namespace RenveTec
                         i++;
                     }
                 }
-                swAmiBrokerNIFTY.Close();
-                fsAmiBrokerNIFTYlog.Close();
+                swLiveData.Close();
+                fsLiveData.Close();
                 //feed the data to amibroker by DataFeeder dll references
                 if (_bSymbolPrevDataTaken)
                 {
@@ -1397,13 +1397,13 @@ namespace RenveTec
             }
             finally
             {
-                if (swAmiBrokerNIFTY != null)
+                if (swLiveData != null)
                 {
-                    swAmiBrokerNIFTY.Close();
+                    swLiveData.Close();
                 }
-                if (fsAmiBrokerNIFTYlog != null)
+                if (fsLiveData != null)
                 {
-                    fsAmiBrokerNIFTYlog.Close();
+                    fsLiveData.Close();
                 }
                 _bLiveDataThreadRunning = false;
             }
