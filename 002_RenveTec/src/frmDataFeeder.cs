@@ -245,8 +245,6 @@ namespace RenveTec
         /// <param name="e"></param>
         private void frmDataFeeder_Load(object sender, System.EventArgs e)
         {
-            Form frmMain = (Form)sender;
-
             _thisConnection.Open();
 
             SetToolTips();
@@ -544,11 +542,7 @@ namespace RenveTec
                 return;
 
 
-            int nProcessOpen = 0;
-
-            nProcessOpen = IsProcessOpen("Broker");
-
-            DataFeederCls objDataFeeder = new DataFeeder.DataFeederCls();
+            int nProcessOpen = IsProcessOpen("Broker");
 
             if (nProcessOpen > 1)
             {
@@ -760,7 +754,7 @@ namespace RenveTec
 
                 cmdRetrieve.ExecuteNonQuery();
             }
-            catch (System.Data.DataException err)
+            catch (System.Data.DataException)
             {
                 UpdateDBforStockListChanges(stateInfo);
             }
@@ -853,8 +847,7 @@ namespace RenveTec
                 //Pass the symbol name to the thread
                 thBackfillData.strStockName = item.SubItems[2].Text;
 
-                string strIndex = "";
-                strIndex = item.SubItems[2].Text.Substring(0, 1);
+                string strIndex = item.SubItems[2].Text.Substring(0, 1);
 
                 if ((strIndex.CompareTo("^") == 0) || (thBackfillData.strStockName.IndexOf('=') > -1))
                     thBackfillData.strIndexName = item.SubItems[2].Text;
@@ -862,8 +855,6 @@ namespace RenveTec
                     thBackfillData.strIndexName = item.SubItems[2].Text + ".NS";
 
                 ThreadPool.QueueUserWorkItem(new WaitCallback(BackfillData), thBackfillData);
-
-                continue;
             }
 
             DisableAllControls();
@@ -1027,7 +1018,7 @@ namespace RenveTec
                 readStream.Close();
                 streamRead.Close();
             }
-            catch (WebException exDownload)
+            catch (WebException)
             {
             }
 
@@ -1047,7 +1038,7 @@ namespace RenveTec
                         File.Delete(strPathtoSaveFile);
                     }
                 }
-                catch (System.Exception ex)
+                catch (System.Exception)
                 {
                 }
             }
@@ -1092,8 +1083,6 @@ namespace RenveTec
 
         public void ShowProgressBar(object stateInfo)
         {
-            int nStage = (int)stateInfo;
-
             EnableAllControls();
         }
 
@@ -1221,10 +1210,10 @@ namespace RenveTec
         /// <param name="e">Elapsed event argument</param>
         public void FeedLiveData(object source, ElapsedEventArgs e)
         {
-            if (_bLiveDataThreadRunning)        //GUARD CLAUSE
+            if (_bLiveDataThreadRunning)
                 return;
 
-            if (!IsThisMarketTime())            //GUARD CLAUSE
+            if (!IsThisMarketTime())
                 return;
 
             _bLiveDataThreadRunning = true;
@@ -1283,7 +1272,7 @@ namespace RenveTec
                 srData.Close();
 
             }
-            catch (System.Exception ex)
+            catch (System.Exception)
             {
                 _bLiveDataThreadRunning = false;
                 return;
@@ -1324,17 +1313,13 @@ namespace RenveTec
                 fsLiveData = new FileStream(strWritePath, FileMode.Create, FileAccess.Write);
                 swLiveData = new StreamWriter(fsLiveData);
 
-                double dcurrprice = 0;
-                double dpreprice = 0;
-
                 _symCurrDataList.Clear();
                 foreach (string astr in _sLiveData)
                 {
-                    strStockName = "";
                     strReqData = "";
                     strSplitParams = astr.Split(',');
 
-                    strStockName = (strSplitParams[0]);
+                    strStockName = strSplitParams[0];
                     strStockName = strStockName.Replace('"', ' ');
                     strStockName = strStockName.Replace(".NS", " ");
                     strStockName = strStockName.Trim();
@@ -1390,7 +1375,7 @@ namespace RenveTec
                 _bLiveDataThreadRunning = false;
                 
             }
-            catch (System.Exception ex)
+            catch (System.Exception)
             {
                 _bLiveDataThreadRunning = false;
                 return;
@@ -1479,7 +1464,6 @@ namespace RenveTec
 
         private void btnTest_Click(object sender, EventArgs e)
         {
-            ASCIIEncoding encoding = new ASCIIEncoding();
         }
 
         private void btnAddNewStocks_Click(object sender, EventArgs e)
