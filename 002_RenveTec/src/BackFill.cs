@@ -165,10 +165,9 @@ namespace RenveTec
                         String[] strSubstring = strLastLine.Split(new Char[] { ',' });
 
                         // Format the string with the exactly Format
-                        IFormatProvider provider1 = new System.Globalization.CultureInfo("en-US", true);
                         String DateTimeToConvert = strSubstring[0] + " " + strSubstring[1];
                         // Parse the string 
-                        LastDateTime = System.DateTime.Parse(DateTimeToConvert, provider1, DateTimeStyles.NoCurrentDateDefault);
+                        LastDateTime = System.DateTime.Parse(DateTimeToConvert, provider, DateTimeStyles.NoCurrentDateDefault);
 
                         OldFile.Close();
                     }
@@ -223,10 +222,9 @@ namespace RenveTec
                             {
                                 // Format the string exactly as needed
 
-                                IFormatProvider provider4 = new System.Globalization.CultureInfo("en-US", true);
                                 String DateTimeToConvert = GetDateTimeFromOffset(Convert.ToInt32(strValuesSplit[0]));
                                 // Parse the string 
-                                DateTime ThisDateTime = System.DateTime.Parse(DateTimeToConvert, provider4, DateTimeStyles.NoCurrentDateDefault);
+                                DateTime ThisDateTime = System.DateTime.Parse(DateTimeToConvert, provider, DateTimeStyles.NoCurrentDateDefault);
 
                                 if (ThisDateTime > LastDateTime)
                                 {

@@ -946,24 +946,22 @@ namespace RenveTec
                     if (bAppendData)
                     {
                         StreamReader srCntrlFileRead = new StreamReader(strPathtoSaveFile);
-                        System.Collections.ArrayList rlstData = new System.Collections.ArrayList();
-                        string rstrline;
+                        System.Collections.ArrayList lstFileLines = new System.Collections.ArrayList();
+                        string strFileLine;
 
-                        while ((rstrline = srCntrlFileRead.ReadLine()) != null)
+                        while ((strFileLine = srCntrlFileRead.ReadLine()) != null)
                         {
-                            rlstData.Add(rstrline);
+                            lstFileLines.Add(strFileLine);
                         }
 
-                        if (rlstData.Count < 1)
+                        if (lstFileLines.Count < 1)
                             return;
-                        string rstrLastLine = (string)rlstData[rlstData.Count - 1];
+                        string strLastLine = (string)lstFileLines[lstFileLines.Count - 1];
 
-                        string[] rstrSplittedLine = rstrLastLine.Split(',');
+                        string[] strSplittedLine = strLastLine.Split(',');
 
-                        CultureInfo rprovider = new CultureInfo("en-US", true);
-                        string strTime;
-                        strTime = rstrSplittedLine[0] + " " + rstrSplittedLine[1];
-                        dtFileTime = DateTime.Parse(strTime, rprovider, DateTimeStyles.NoCurrentDateDefault);
+                        string strTime = strSplittedLine[0] + " " + strSplittedLine[1];
+                        dtFileTime = DateTime.Parse(strTime, provider, DateTimeStyles.NoCurrentDateDefault);
 
                         srCntrlFileRead.Close();
                     }
@@ -999,10 +997,9 @@ namespace RenveTec
                         //don't write the read value to file , if file time >= time of read value
                         if (bAppendData && !bStartWriting)
                         {
-                            CultureInfo xprovider = new CultureInfo("en-US", true);
-                            string xstrOffsetTime = GetDateTimeFromOffset(Convert.ToInt32(strWriteLine[0]));
-                            DateTime xdtOffsetTime = DateTime.Parse(xstrOffsetTime, xprovider, DateTimeStyles.NoCurrentDateDefault);
-                            if (xdtOffsetTime > dtFileTime)
+                            string strOffsetTime = GetDateTimeFromOffset(Convert.ToInt32(strWriteLine[0]));
+                            DateTime dtOffsetTime = DateTime.Parse(strOffsetTime, provider, DateTimeStyles.NoCurrentDateDefault);
+                            if (dtOffsetTime > dtFileTime)
                             {
                                 bStartWriting = true;
                             }
