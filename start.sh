@@ -5,7 +5,7 @@
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 port=${QUOTE_PORT:-8089}
-cd "$here/002_RenveTec/src/bin/Debug/net48"
+cd "$here/RenveTec/src/bin/Debug/net48"
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 mono "$here/stubs/QuoteServer/bin/Debug/net48/QuoteServer.exe" "$port" &
 cp /bin/sleep Broker
